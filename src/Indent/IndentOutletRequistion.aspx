@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="~/Indent/IndentOutletRequistion.aspx.vb" Inherits="Indent_IndentOutletRequistion" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="IndentOutletRequistion.aspx.vb" Inherits="Indent_IndentOutletRequistion" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -48,7 +48,7 @@
                 </div>
             </ProgressTemplate>
         </asp:UpdateProgress>
-        <asp:UpdatePanel ID="UpdatePanel2" runat="server" style="width: 100%;">
+        <asp:UpdatePanel ID="UpdatePanel2" runat="server">
             <ContentTemplate>
                 <div style="width: 100%;">
                     <table>

@@ -168,9 +168,9 @@ Partial Class Indent_IndentOutletRequistion
                     txtToDate.Focus()
                     Exit Sub
                 Else
-                    ' A from date equal to the last requisition end date gives a difference of 0
-                    ' and is accepted. Only a from date strictly earlier is rejected.
-                    If DateDiff("d", ReqEndDate, FromDate) < 0 Then
+                    ' Day D, the last requisition end date, was already requested, so a from date
+                    ' on or before D is rejected. The range must start on D+1 or later.
+                    If DateDiff("d", ReqEndDate, FromDate) <= 0 Then
                         _genfun.RunScript(Me, "ShowError('Warning','Auto requisition already done upto " & ReqEndDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " ');", False)
                         txtToDate.Focus()
                         Exit Sub
