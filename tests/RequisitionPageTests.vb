@@ -4,7 +4,8 @@
 ''' </summary>
 Public Class RequisitionPageTests
 
-    Private Const PageUrl As String = "http://127.0.0.1:8089/Indent/IndentOutletRequistion.aspx"
+    Private Const Site As String = "http://127.0.0.1:8089/"
+    Private Const PageUrl As String = Site & "Indent/IndentOutletRequistion.aspx"
     Private ReadOnly Client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()})
     Private LastUrl, Html As String
 
@@ -70,7 +71,7 @@ Public Class RequisitionPageTests
     End Sub
 
     Private Sub SignIn(Optional ByVal outlet As String = "OUT1")
-        Send(PageUrl)
+        Send(Site & "Login.aspx?ReturnUrl=%2fIndent%2fIndentOutletRequistion.aspx")
         Post("txtUserCode", "U1", "txtUserName", "Tester", "txtOutletCode", outlet, "btnSignIn", "Sign in")
     End Sub
 
@@ -166,6 +167,16 @@ Public Class RequisitionPageTests
         Assert.DoesNotContain("$('#btnPrint').trigger('click');", Html)
         Post("hdnActionState", "Print", "__EVENTTARGET", "MsgButton")
         Assert.Contains("$('#btnPrint').trigger('click');", Html)
+    End Sub
+
+    <Fact>
+    Public Sub StoreLookupGivesTheMatchingStoresOfTheOutletOnly()
+        SignIn()
+        Send(Site & "Indent/StoreLookup.ashx?term=pharm")
+        Assert.Equal("[{""code"":""ST1"",""value"":""Main Pharmacy""}]", Html)
+        SignIn("OUT2")
+        Send(Site & "Indent/StoreLookup.ashx?term=store")
+        Assert.Equal("[]", Html)
     End Sub
 
 End Class

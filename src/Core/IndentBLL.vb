@@ -29,6 +29,14 @@ Namespace Cylaza.Mediware.CAS.Core
         End Function
 
         ''' <summary>
+        ''' The outlet's stores whose name contains the text, whatever its case.
+        ''' </summary>
+        Public Function GetOutletStores(ByVal outletCode As String, ByVal text As String) As DataTable
+            Return GetTable("SELECT s.st_code, s.st_name FROM outlet_store o JOIN store s ON s.st_code = o.oud_storecode " &
+                            "WHERE o.oud_outletcode = $1 AND strpos(upper(s.st_name), upper($2)) > 0 ORDER BY s.st_name", outletCode, text)
+        End Function
+
+        ''' <summary>
         ''' The quantity on hand in the store's stock, 0 when it holds none.
         ''' </summary>
         Public Function GetRequisitionQOH(ByVal storeCode As String) As Object

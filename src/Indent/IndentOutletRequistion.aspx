@@ -8,6 +8,9 @@
     <link href="../css/EMRStyle.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/EMRPatientRecord.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
+    <script src="../jqueryui/js/jquery.min.js" type="text/javascript"></script>
+    <script src="../jqueryui/js/jquery-ui.min.js" type="text/javascript"></script>
+    <script src="IndentOutletRequistion.js" type="text/javascript"></script>
     <style type="text/css">
         .button {
             padding: 5px 5px;

@@ -1,0 +1,1 @@
+<%@ WebHandler Language="VB" CodeBehind="StoreLookup.ashx.vb" Class="Indent_StoreLookup" %>
