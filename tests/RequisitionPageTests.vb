@@ -179,4 +179,18 @@ Public Class RequisitionPageTests
         Assert.Equal("[]", Html)
     End Sub
 
+    <Fact>
+    Public Sub PrintViewShowsASavedRequisition()
+        SignIn()
+        PickStore("ST2", "General Store")
+        Post("__EVENTTARGET", "btnLoad")
+        Post("__EVENTTARGET", "btnSave")
+        Send(Site & "Indent/IndentRequisitionPrint.aspx?code=" & Sql("SELECT max(srq_slno) FROM store_req"))
+        Assert.Matches("CEFTRIAXONE 1G INJECTION</td>\s*<td[^>]*>2</td>[\s\S]*PARACETAMOL 500MG TABLET</td>\s*<td[^>]*>12</td>", Html)
+        Assert.Contains("window.print();", Html)
+        Send(Site & "Indent/IndentRequisitionPrint.aspx?code=999")
+        Assert.Contains("Requisition not found", Html)
+        Assert.DoesNotContain("window.print();", Html)
+    End Sub
+
 End Class

@@ -37,6 +37,17 @@ Namespace Cylaza.Mediware.CAS.Core
         End Function
 
         ''' <summary>
+        ''' A saved requisition with its store and item names, a row for each of its lines; none when
+        ''' there is no requisition of that number.
+        ''' </summary>
+        Public Function GetRequisitionPrint(ByVal slno As String) As DataTable
+            Return GetTable("SELECT r.srq_slno, to_char(r.srq_date, 'DD/MM/YYYY HH24:MI') AS srq_date, r.srq_outletcode, s.st_name, r.srq_rqtby, r.srq_remarks, " &
+                            "i.itc_alias, i.itc_desc, l.srn_qty, l.srn_qoh FROM store_req r JOIN store s ON s.st_code = r.srq_storecode " &
+                            "JOIN store_req_item l ON l.srq_slno = r.srq_slno JOIN item i ON i.it_code = l.it_code " &
+                            "WHERE r.srq_slno::text = $1 ORDER BY l.srn_sno", slno)
+        End Function
+
+        ''' <summary>
         ''' The quantity on hand in the store's stock, 0 when it holds none.
         ''' </summary>
         Public Function GetRequisitionQOH(ByVal storeCode As String) As Object

@@ -71,4 +71,8 @@ $(document).on('keydown', '#txtStore', function (e) {
     $('.chkActive').prop('checked', this.checked);
 }).on('click', '#btnClose', function () {
     window.close();
+}).on('click', '#btnPrint', function () {
+    // Opens the print view of the requisition just saved, instead of btnPrint's own postback.
+    window.open('IndentRequisitionPrint.aspx?code=' + encodeURIComponent($(this).attr('data-code')));
+    return false;
 });
