@@ -7,7 +7,8 @@ Namespace Cylaza.Mediware.CAS.Core
 
         ''' <summary>
         ''' Registers the script to run in the browser after the page loads, on a full load and
-        ''' after each UpdatePanel postback. Each call gets its own key, so none is dropped.
+        ''' after each UpdatePanel postback, whichever isStartup is. Each call gets its own key, so
+        ''' none is dropped.
         ''' </summary>
         Public Sub RunScript(ByVal page As UI.Page, ByVal script As String, ByVal isStartup As Boolean)
             UI.ScriptManager.RegisterStartupScript(page, page.GetType(), Guid.NewGuid().ToString("N"), script, True)
