@@ -139,7 +139,7 @@ Public Class RequisitionPageTests
         Assert.Contains("ShowError('Info','Data saved successfully');", Html)
         Assert.Contains("UserMsgBox('Do you want to print ?','Print Confirmation');", Html)
         Assert.Contains("data-code=""" & Sql("SELECT max(srq_slno) FROM store_req") & """", Html)
-        Assert.Equal("IT1|12|55", Sql("SELECT it_code, srn_qty, srn_qoh FROM store_req_item"))
+        Assert.Equal("IT1|12|40", Sql("SELECT it_code, srn_qty, srn_qoh FROM store_req_item"))
         Assert.Equal(Day(-1), Sql("SELECT to_char(oud_laststorereqdt, 'DD/MM/YYYY') FROM outlet_store WHERE oud_storecode = 'ST2'"))
 
         PickStore("ST1", "Main Pharmacy")

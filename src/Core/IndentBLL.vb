@@ -48,11 +48,11 @@ Namespace Cylaza.Mediware.CAS.Core
         End Function
 
         ''' <summary>
-        ''' The quantity on hand in the store's stock, 0 when it holds none.
+        ''' The item's quantity on hand in the store's stock, 0 when it holds none.
         ''' </summary>
-        Public Function GetRequisitionQOH(ByVal storeCode As String) As Object
+        Public Function GetRequisitionQOH(ByVal storeCode As String, ByVal itemCode As String) As Object
             Using con As NpgsqlConnection = Open()
-                Return Command(con, "SELECT COALESCE(SUM(qoh), 0) FROM stock WHERE st_code = $1", storeCode).ExecuteScalar()
+                Return Command(con, "SELECT COALESCE(SUM(qoh), 0) FROM stock WHERE st_code = $1 AND it_code = $2", storeCode, itemCode).ExecuteScalar()
             End Using
         End Function
 

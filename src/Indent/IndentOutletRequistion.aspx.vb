@@ -365,7 +365,7 @@ Partial Class Indent_IndentOutletRequistion
                         ' Both quantities hold the same number.
                         outletStoreItem.Uom_Qty = outletStoreItem.Srn_Qty
                         outletStoreItem.Uom_Type = "N"
-                        Qty = CDbl(_IndentBLL.GetRequisitionQOH(hdnStore.Value))
+                        Qty = CDbl(_IndentBLL.GetRequisitionQOH(hdnStore.Value, outletStoreItem.Item_Code))
                         If Not IsNothing(Qty) Then
                             outletStoreItem.Srn_Qoh = CStr(IIf(IsDBNull(Qty), "", Qty))
                         End If
@@ -385,7 +385,8 @@ Partial Class Indent_IndentOutletRequistion
             End If
 
         Catch ex As Exception
-            ' The exception is not logged here. The caller only shows a generic save error.
+            ' Logged here, as the caller only shows a generic save error.
+            _genfun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + Web.HttpContext.Current.Request.RawUrl, ex, "", "")
             Return Nothing
         End Try
     End Function
