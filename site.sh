@@ -8,7 +8,8 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all PATH="$PWD/stubs:$PATH" PGPASSWORD=indent
 dpkg -s mono-fastcgi-server4 nginx-light postgresql >/dev/null 2>&1 ||
     { apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q --no-install-recommends mono-fastcgi-server4 nginx-light postgresql; }
-pg_ctlcluster 15 main start 2>/dev/null || true
+# A server stopped without shutting down leaves lock files that may name a live process.
+pg_isready -qh 127.0.0.1 || { rm -f /var/run/postgresql/.s.PGSQL.5432.lock /var/lib/postgresql/15/main/postmaster.pid; pg_ctlcluster 15 main start; }
 su postgres -c "psql -qc \"CREATE ROLE indent LOGIN PASSWORD 'indent'\"" 2>/dev/null || true
 su postgres -c "createdb -O indent indent" 2>/dev/null || true
 db="psql -qX postgresql://indent@127.0.0.1/indent"
