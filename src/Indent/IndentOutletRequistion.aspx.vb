@@ -329,9 +329,9 @@ Partial Class Indent_IndentOutletRequistion
 #Region "Save Data"
     Public Function SaveData() As Object
         Dim outletRequistion As New StoreNewRequisitionDto
-        Dim Qty As Double
+        Dim Qoh As Double
         Dim result As Object
-        Dim Inserted As Integer
+        Dim RowIndex As Integer
         Dim outletStoreItem As StoreNewRequisItem
         Dim req_todt As Date
         Try
@@ -354,20 +354,20 @@ Partial Class Indent_IndentOutletRequistion
             outletRequistion.StoreAutoReqType = "AUTO"
 
             With RptrOutletRequisition
-                For Inserted = 0 To RptrOutletRequisition.Items.Count - 1
-                    If CType(.Items(Inserted).FindControl("chkActive"), HtmlControls.HtmlInputCheckBox).Checked = True Then
+                For RowIndex = 0 To RptrOutletRequisition.Items.Count - 1
+                    If CType(.Items(RowIndex).FindControl("chkActive"), HtmlControls.HtmlInputCheckBox).Checked = True Then
                         outletStoreItem = New StoreNewRequisItem
-                        outletStoreItem.Item_Code = CType(.Items(Inserted).FindControl("hdnItCode"), HtmlControls.HtmlInputHidden).Value
+                        outletStoreItem.Item_Code = CType(.Items(RowIndex).FindControl("hdnItCode"), HtmlControls.HtmlInputHidden).Value
                         ' CInt throws on an empty or non-numeric value, and that makes SaveData
                         ' return Nothing. A fractional value is rounded to the nearest even
                         ' number, so 2.5 becomes 2 and 3.5 becomes 4.
-                        outletStoreItem.Srn_Qty = CInt(CType(.Items(Inserted).FindControl("hdnQty"), HtmlControls.HtmlInputHidden).Value)
+                        outletStoreItem.Srn_Qty = CInt(CType(.Items(RowIndex).FindControl("hdnQty"), HtmlControls.HtmlInputHidden).Value)
                         ' Both quantities hold the same number.
                         outletStoreItem.Uom_Qty = outletStoreItem.Srn_Qty
                         outletStoreItem.Uom_Type = "N"
-                        Qty = CDbl(_IndentBLL.GetRequisitionQOH(hdnStore.Value, outletStoreItem.Item_Code))
-                        If Not IsNothing(Qty) Then
-                            outletStoreItem.Srn_Qoh = CStr(IIf(IsDBNull(Qty), "", Qty))
+                        Qoh = CDbl(_IndentBLL.GetRequisitionQOH(hdnStore.Value, outletStoreItem.Item_Code))
+                        If Not IsNothing(Qoh) Then
+                            outletStoreItem.Srn_Qoh = CStr(IIf(IsDBNull(Qoh), "", Qoh))
                         End If
                         outletStoreItem.StoreReqRemarks = "Auto Requisition"
                         outletRequistion.ReqStoreItem.Add(outletStoreItem)
