@@ -91,13 +91,12 @@ Partial Class Indent_IndentOutletRequistion
 
     Protected Sub btnLoad_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLoad.ServerClick
 
-        Dim _dtbl As New DataTable
+        Dim _dtbl As DataTable
         Dim outletRequistion As New StoreNewRequisitionDto
         Dim FromDate, ReqEndDate, ToDate As Date
         Dim _dtblLastReq As DataTable
         Try
 
-            _dtblLastReq = New DataTable
             ' Read before the store is validated. It is used only by the overlap check further
             ' down.
             _dtblLastReq = _IndentBLL.GetAutoRequistionDate(hdnStore.Value, Session("IndentOutletCode").ToString())
@@ -330,7 +329,6 @@ Partial Class Indent_IndentOutletRequistion
     Public Function SaveData() As Object
         Dim outletRequistion As New StoreNewRequisitionDto
         Dim Qoh As Double
-        Dim result As Object
         Dim RowIndex As Integer
         Dim outletStoreItem As StoreNewRequisItem
         Dim req_todt As Date
@@ -378,8 +376,7 @@ Partial Class Indent_IndentOutletRequistion
 
             ' When no row is ticked the insert is never called.
             If outletRequistion.ReqStoreItem.Count > 0 Then
-                result = _IndentBLL.InsertRequisitionRequest(outletRequistion)
-                Return result
+                Return _IndentBLL.InsertRequisitionRequest(outletRequistion)
             Else
                 Return "N"
             End If
